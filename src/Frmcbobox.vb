@@ -1,0 +1,74 @@
+Public Class Frmcbobox
+    Public available As Boolean = True
+    Public ind() As Integer
+
+    Private Sub l_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l.Click
+        Fmain.usercomm.Text = Me.l.Text
+    End Sub
+
+    Private Sub l_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles l.DoubleClick
+        Try
+            ' Opens the file with its associated application; any failure, including no selection,
+            ' shows the message.
+            Process.Start(Me.l.SelectedItem.ToString())
+        Catch
+            MsgBox("TheSearcher cannot find any application to open this file")
+        End Try
+
+    End Sub
+
+    Private Sub Frmcbobox_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        available = False
+    End Sub
+
+    Private Sub txtSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyDown
+        If e.KeyCode = Keys.Escape Then
+            Me.Close()
+        End If
+    End Sub
+
+    Private Sub txtSearch_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
+        Dim p As String = Me.txtSearch.Text.Trim.ToLower
+        Try
+
+
+            Dim co As Integer = 0
+            ' Blank or whitespace-only input leaves the previous results and title in place
+            ' instead of clearing them.
+            If Not p = "" Then
+                Me.l.Items.Clear()
+                Dim c As String = ""
+                Dim s As New Stopwatch()
+                s.Start()
+                ' Suspends repainting while items are added, so large result sets draw once at
+                ' EndUpdate.
+                Me.l.BeginUpdate()
+
+                For i As Integer = 0 To Fmain.searchWithinArr.Count - 1
+                    ' InStr returns 0 when absent; Text comparison already ignores case, and
+                    ' surrounding spaces were trimmed from the term.
+                    If Not InStr(1, Fmain.searchWithinArr(i), p, CompareMethod.Text) = 0 Then
+
+                        Me.l.Items.Add(Fmain.searchWithinArr(i))
+                    End If
+                Next
+                Me.l.EndUpdate()
+                s.Stop()
+                Me.Text = "Search with-in search: Showing " & Me.l.Items.Count & " elements."
+
+            End If
+
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
+
+    End Sub
+
+    Private Sub Frmcbobox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+        Me.txtSearch.Focus()
+    End Sub
+
+    Private Sub Frmcbobox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Me.l.ContextMenuStrip = Fmain.listContxtMnu
+    End Sub
+End Class
