@@ -1,0 +1,24 @@
+''' <summary>
+''' Drive watcher. Fmain_Load makes one per ready fixed drive, sets path to the drive's root and
+''' shows it. The form stays out of sight; each file created under path, subfolders included, is
+''' queued in Fmain.toBePushedToIndex unless the indexer is rebuilding db.tsm.
+''' </summary>
+Public Class ff
+    Public path As String
+
+    Private Sub ff_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' The handle exists from here on, so the watcher's events reach the UI thread's Fmain.
+        watcher.Path = path
+        watcher.EnableRaisingEvents = True
+    End Sub
+
+    Private Sub ff_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        Me.Hide()
+    End Sub
+
+    Private Sub watcher_Created(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs) Handles watcher.Created
+        If Not Fmain.indexing Then
+            Fmain.toBePushedToIndex.Add(e.FullPath)
+        End If
+    End Sub
+End Class
