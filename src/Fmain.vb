@@ -84,7 +84,8 @@ Public Class Fmain
             l.Items.Clear()
 
             ' A new search_em_all control is created for every search and added to the form.
-            ' backySearcher then runs its BeginSearch with STR off the UI thread.
+            ' backySearcher hands STR to its BeginSearch on the UI thread, which touches this
+            ' form's list; the walk itself runs on the control's own thread.
             activeSearcher = New TSM_searcher.search_em_all
             Me.Controls.Add(activeSearcher)
             ' RunWorkerAsync throws InvalidOperationException while backySearcher is still busy,
@@ -357,7 +358,7 @@ Public Class Fmain
 
 
     Private Sub backySearcher_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles backySearcher.DoWork
-        activeSearcher.BeginSearch(e.Argument.ToString)
+        activeSearcher.Invoke(New Action(Of String)(AddressOf activeSearcher.BeginSearch), e.Argument.ToString)
     End Sub
 
     Private Sub StartSearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartSearchToolStripMenuItem.Click

@@ -16,6 +16,10 @@ Public Class ff
         Me.Hide()
     End Sub
 
+    Private Sub ff_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        watcher.Dispose()
+    End Sub
+
     Private Sub watcher_Created(ByVal sender As Object, ByVal e As System.IO.FileSystemEventArgs) Handles watcher.Created
         If Not Fmain.indexing Then
             Fmain.toBePushedToIndex.Add(e.FullPath)

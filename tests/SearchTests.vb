@@ -1,0 +1,135 @@
+Imports System.IO
+
+Public Class SearchTests
+    Inherits OnThePc
+
+    <Fact>
+    Sub StartLeavesAHiddenWatcherOnTheDriveThatQueuesNewFiles()
+        File.Delete(dbFile)
+        Dim dir = NewFolder()
+        Dim f = StartMain()
+        Assert.False(f.radioIndex.Enabled)
+        Dim watcher = Application.OpenForms.OfType(Of Global.TheSearcher.ff)().Single()
+        Assert.Equal("/", watcher.path)
+        Pump(Function() Not watcher.Visible)
+        Assert.False(watcher.ShowInTaskbar)
+
+        File.WriteAllText(dir & "/new.txt", "")
+        Pump(Function() f.toBePushedToIndex.Contains(dir & "/new.txt"))
+        f.indexing = True
+        File.WriteAllText(dir & "/later.txt", "")
+        Wait(1000)
+        Assert.DoesNotContain(dir & "/later.txt", f.toBePushedToIndex)
+    End Sub
+
+    <Fact>
+    Sub NormalSearchListsExactlyTheMatchingFiles()
+        Dim dir = NewFolder("a.txt", "b.log", "sub/c.txt", "report.doc", "reports", "old report.txt")
+        Dim f = StartMain()
+        f.txtFolder.Text = dir
+        f.txtFile.Text = "*.txt"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Assert.Contains("count: 3 ", f.Text)
+        Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+
+        f.txtFile.Text = "report"
+        Raise(f.txtFile, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+        Assert.Equal("*report*.*", f.strFile)
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Assert.Equal({dir & "/old report.txt", dir & "/report.doc", dir & "/reports"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+    End Sub
+
+    <Fact>
+    Sub AnEmptyFolderBoxIsRefusedAndNothingIsSearched()
+        Dim f = StartMain()
+        f.l.Items.Add("earlier result")
+        f.txtFile.Text = "*.txt"
+        Dim seen = Answer("OK")
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Wait(500)
+        Assert.Equal({"Please check that the Folder Name and/or File Name are correctly placed."}, seen)
+        Assert.Equal("", f.txtFile.Text & f.txtFolder.Text)
+        Assert.Equal({"earlier result"}, f.l.Items.Cast(Of String)())
+    End Sub
+
+    <Fact>
+    Sub StopSearchEndsALongWalkEarly()
+        Dim all = Directory.GetFiles("/usr", "*.*", SearchOption.AllDirectories).Length
+        Dim f = StartMain()
+        f.txtFolder.Text = "/usr"
+        f.txtFile.Text = "*.*"
+        ' Stop is clicked 1 ms after the walk has started.
+        AddHandler f.TextChanged, Sub()
+                                      If f.Text.StartsWith("starting") Then
+                                          Threading.Thread.Sleep(1)
+                                          f.StopSearchToolStripMenuItem.PerformClick()
+                                      End If
+                                  End Sub
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Dim found = CInt(f.Text.Split({"count: "}, StringSplitOptions.None)(1).Split(" "c)(0))
+        Console.WriteLine(found & " of " & all)
+        Assert.InRange(found, 0, all - 1)
+        Assert.Equal(found, f.l.Items.Count)
+    End Sub
+
+    <Fact>
+    Sub SearchWithinResultsKeepsThoseHoldingTheText()
+        Dim dir = NewFolder("Alpha.txt", "alphabet.log", "beta.txt")
+        Dim f = StartMain()
+        f.txtFolder.Text = dir
+        f.txtFile.Text = "*.*"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        f.SearchWithinSearchToolStripMenuItem.PerformClick()
+        Dim within = Forms.Frmcbobox
+        Assert.True(within.Visible)
+        within.txtSearch.Text = "ALPHA"
+        Assert.Equal({dir & "/alpha.txt", dir & "/alphabet.log"}, within.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+        Assert.Equal("Search with-in search: Showing 2 elements.", within.Text)
+    End Sub
+
+    <Fact>
+    Sub AClickedResultCanBeCopiedAndTheListCleared()
+        Dim dir = NewFolder("a.txt")
+        Dim f = StartMain()
+        f.txtFolder.Text = dir
+        f.txtFile.Text = "a.txt"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        f.l.SelectedIndex = 0
+        Raise(f.l, "OnClick", EventArgs.Empty)
+        Assert.Equal(dir & "/a.txt", f.usercomm.Text)
+
+        f.cpyAdd.PerformClick()
+        Assert.Equal(dir & "/a.txt", Clipboard.GetText())
+        Assert.Equal("Address copied: " & dir & "/a.txt", f.usercomm.Text)
+
+        Raise(f.l, "OnClick", EventArgs.Empty)
+        Answer("OK", f.copyDiolog, dir & "/copy.txt")
+        Dim copied = False
+        AddHandler f.bckCopy.RunWorkerCompleted, Sub() copied = True
+        f.cpyFile.PerformClick()
+        Pump(Function() copied)
+        Assert.Equal("a.txt", File.ReadAllText(dir & "/copy.txt"))
+
+        f.ClearToolStripMenuItem.PerformClick()
+        Assert.Empty(f.l.Items)
+    End Sub
+
+    <Fact>
+    Sub HideLeavesTheTrayIconThatShowsTheWindowWhereItWas()
+        Dim f = StartMain()
+        Dim was = f.Location
+        f.HideToolStripMenuItem.PerformClick()
+        Assert.False(f.Visible Or f.ShowInTaskbar)
+        Raise(f.NotifyIcon1, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        Pump(Function() f.Visible And f.Opacity = 1)
+        Assert.True(f.ShowInTaskbar)
+        Assert.Equal(was, f.Location)
+
+        Raise(f.txtFile, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+        Assert.False(f.Visible Or f.ShowInTaskbar)
+    End Sub
+End Class
