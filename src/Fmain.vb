@@ -16,7 +16,7 @@ Public Class Fmain
     Public indexes As String
     Public windir As String
     Public str_copyFile As String
-    Public dbFileName As String = My.Application.Info.DirectoryPath + "\db.tsm"
+    Public dbFileName As String = IO.Path.Combine(My.Application.Info.DirectoryPath, "db.tsm")
     Public indexarr() As String
     Public toBePushedToIndex As New List(Of String)()
     Public searchWithinArr() As String
@@ -554,5 +554,6 @@ err:
     End Sub
 
     Private Sub tmrPushToIndex_Tick(sender As Object, e As System.EventArgs) Handles tmrPushToIndex.Tick
+        pushIntoIndex()
     End Sub
 End Class

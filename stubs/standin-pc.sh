@@ -2,7 +2,8 @@
 # Stand-in for a Windows PC whose one drive is "/" (its "C:\"). On this host "/" cannot be
 # watched or walked as a Windows drive can, so COMMAND runs chrooted into ROOT: a private mount
 # namespace, Mono's files hard-linked in, a copy of /etc, APPDIR copied to /app, and whatever the
-# user puts in ROOT. /proc is mounted only until Mono has started, then taken away again.
+# user puts in ROOT. /proc is mounted only until Mono has started and loaded its first assembly
+# from /app, then taken away again.
 # Usage (as root): stubs/standin-pc.sh ROOT APPDIR COMMAND [ARG...]
 # ROOT must be on the same filesystem as /usr.
 set -e
@@ -28,7 +29,7 @@ mount -t proc proc "$R/proc"
 chroot "$R" "$@" &
 pid=$!
 for i in $(seq 600); do
-    grep -qs mscorlib "/proc/$pid/maps" || ! kill -0 $pid 2>/dev/null && break
+    grep -qsF "$R/app/" "/proc/$pid/maps" || ! kill -0 $pid 2>/dev/null && break
     sleep 0.05
 done
 umount -l "$R/proc"

@@ -19,6 +19,11 @@ Public MustInherit Class OnThePc
 
     Protected ReadOnly dbFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "db.tsm")
 
+    ''' <summary>Each test starts with no index beside the program.</summary>
+    Sub New()
+        File.Delete(dbFile)
+    End Sub
+
     ''' <summary>A new folder on the drive holding the given files (empty ones).</summary>
     Protected Function NewFolder(ParamArray files() As String) As String
         Dim dir = "/home/t" & Guid.NewGuid().ToString("N").Substring(0, 8)

@@ -5,7 +5,6 @@ Public Class SearchTests
 
     <Fact>
     Sub StartLeavesAHiddenWatcherOnTheDriveThatQueuesNewFiles()
-        File.Delete(dbFile)
         Dim dir = NewFolder()
         Dim f = StartMain()
         Assert.False(f.radioIndex.Enabled)
@@ -69,7 +68,6 @@ Public Class SearchTests
         f.StartSearchToolStripMenuItem.PerformClick()
         Pump(Function() f.Text.StartsWith("done in ["))
         Dim found = CInt(f.Text.Split({"count: "}, StringSplitOptions.None)(1).Split(" "c)(0))
-        Console.WriteLine(found & " of " & all)
         Assert.InRange(found, 0, all - 1)
         Assert.Equal(found, f.l.Items.Count)
     End Sub
