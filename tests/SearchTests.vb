@@ -116,6 +116,43 @@ Public Class SearchTests
         Assert.Empty(f.l.Items)
     End Sub
 
+    Declare Function chmod Lib "libc" (ByVal path As String, ByVal mode As Integer) As Integer
+
+    <Fact>
+    Sub OpenFolderHandsExplorerTheClickedResult()
+        Dim dir = NewFolder("a b.txt")
+        ' An explorer on PATH that records its arguments, one per line.
+        File.WriteAllText("/tmp/explorer", "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > /tmp/explorer.args" & vbLf)
+        chmod("/tmp/explorer", &O755)
+        File.Delete("/tmp/explorer.args")
+        Environment.SetEnvironmentVariable("PATH", "/tmp:" & Environment.GetEnvironmentVariable("PATH"))
+        Dim f = StartMain()
+        f.txtFolder.Text = dir
+        f.txtFile.Text = "*.txt"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        f.l.SelectedIndex = 0
+        Raise(f.l, "OnClick", EventArgs.Empty)
+        f.opnFolder.PerformClick()
+        Pump(Function() File.Exists("/tmp/explorer.args") AndAlso File.ReadAllText("/tmp/explorer.args").EndsWith(vbLf))
+        Assert.Equal("/select," & dir & "/a b.txt" & vbLf, File.ReadAllText("/tmp/explorer.args"))
+    End Sub
+
+    <Fact>
+    Sub DoubleClickOnAResultWhoseFileIsGoneSaysSo()
+        Dim dir = NewFolder("a.txt")
+        Dim f = StartMain()
+        f.txtFolder.Text = dir
+        f.txtFile.Text = "*.txt"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        f.l.SelectedIndex = 0
+        File.Delete(dir & "/a.txt")
+        Dim seen = Answer("OK")
+        Raise(f.l, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal({"This file doesn't exists"}, seen)
+    End Sub
+
     <Fact>
     Sub HideLeavesTheTrayIconThatShowsTheWindowWhereItWas()
         Dim f = StartMain()
