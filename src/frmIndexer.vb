@@ -44,8 +44,9 @@ Public Class frmIndexer
     End Sub
 
     Private Sub b_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bckINdexer.DoWork
-        ' Runs on the worker thread, so it must not touch form controls directly.
-        indexer.BeginSearch("*.*")
+        ' Runs on the worker thread, so it must not touch form controls directly: BeginSearch,
+        ' which touches Fmain's list and title, runs on the UI thread and starts the walk.
+        indexer.Invoke(New Action(Of String)(AddressOf indexer.BeginSearch), "*.*")
     End Sub
 
     Private Sub can_ind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles can_ind.Click

@@ -46,6 +46,16 @@ Public MustInherit Class OnThePc
         Return f
     End Function
 
+    ''' <summary>Starts Fmain and runs a normal search from the menu; returns once it is done.</summary>
+    Protected Function SearchIn(ByVal folder As String, ByVal pattern As String) As Global.TheSearcher.Fmain
+        Dim f = StartMain()
+        f.txtFolder.Text = folder
+        f.txtFile.Text = pattern
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Return f
+    End Function
+
     ''' <summary>Pumps the UI thread until the condition holds; fails after the time limit.</summary>
     Protected Sub Pump(ByVal done As Func(Of Boolean), Optional ByVal seconds As Integer = 30, <Runtime.CompilerServices.CallerLineNumber> Optional ByVal line As Integer = 0)
         Dim watch = Stopwatch.StartNew()

@@ -24,11 +24,7 @@ Public Class SearchTests
     <Fact>
     Sub NormalSearchListsExactlyTheMatchingFiles()
         Dim dir = NewFolder("a.txt", "b.log", "sub/c.txt", "report.doc", "reports", "old report.txt")
-        Dim f = StartMain()
-        f.txtFolder.Text = dir
-        f.txtFile.Text = "*.txt"
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        Dim f = SearchIn(dir, "*.txt")
         Assert.Contains("count: 3 ", f.Text)
         Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
 
@@ -75,11 +71,7 @@ Public Class SearchTests
     <Fact>
     Sub SearchWithinResultsKeepsThoseHoldingTheText()
         Dim dir = NewFolder("Alpha.txt", "alphabet.log", "beta.txt")
-        Dim f = StartMain()
-        f.txtFolder.Text = dir
-        f.txtFile.Text = "*.*"
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        Dim f = SearchIn(dir, "*.*")
         f.SearchWithinSearchToolStripMenuItem.PerformClick()
         Dim within = Forms.Frmcbobox
         Assert.True(within.Visible)
@@ -91,11 +83,7 @@ Public Class SearchTests
     <Fact>
     Sub AClickedResultCanBeCopiedAndTheListCleared()
         Dim dir = NewFolder("a.txt")
-        Dim f = StartMain()
-        f.txtFolder.Text = dir
-        f.txtFile.Text = "a.txt"
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        Dim f = SearchIn(dir, "a.txt")
         f.l.SelectedIndex = 0
         Raise(f.l, "OnClick", EventArgs.Empty)
         Assert.Equal(dir & "/a.txt", f.usercomm.Text)
@@ -126,11 +114,7 @@ Public Class SearchTests
         chmod("/tmp/explorer", &O755)
         File.Delete("/tmp/explorer.args")
         Environment.SetEnvironmentVariable("PATH", "/tmp:" & Environment.GetEnvironmentVariable("PATH"))
-        Dim f = StartMain()
-        f.txtFolder.Text = dir
-        f.txtFile.Text = "*.txt"
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        Dim f = SearchIn(dir, "*.txt")
         f.l.SelectedIndex = 0
         Raise(f.l, "OnClick", EventArgs.Empty)
         f.opnFolder.PerformClick()
@@ -141,11 +125,7 @@ Public Class SearchTests
     <Fact>
     Sub DoubleClickOnAResultWhoseFileIsGoneSaysSo()
         Dim dir = NewFolder("a.txt")
-        Dim f = StartMain()
-        f.txtFolder.Text = dir
-        f.txtFile.Text = "*.txt"
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        Dim f = SearchIn(dir, "*.txt")
         f.l.SelectedIndex = 0
         File.Delete(dir & "/a.txt")
         Dim seen = Answer("OK")
