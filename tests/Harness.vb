@@ -24,7 +24,7 @@ Public MustInherit Class OnThePc
         File.Delete(dbFile)
     End Sub
 
-    ''' <summary>A new folder on the drive holding the given files (empty ones).</summary>
+    ''' <summary>A new folder on the drive holding the given files, each holding its own name.</summary>
     Protected Function NewFolder(ParamArray files() As String) As String
         Dim dir = "/home/t" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Directory.CreateDirectory(dir)
