@@ -62,9 +62,9 @@ Public Class Fmain
             e.SuppressKeyPress = True
             txtFile.Focus()
         ElseIf e.KeyCode = Keys.Escape Then
-            Me.Hide()
             ShowIcon = False
             ShowInTaskbar = False
+            Me.Hide()
         End If
     End Sub
     Private Sub NORMAL_START()
@@ -147,9 +147,9 @@ Public Class Fmain
             End If
 
         ElseIf e.KeyCode = Keys.Escape Then
-            Me.Hide()
             ShowIcon = False
             ShowInTaskbar = False
+            Me.Hide()
         End If
     End Sub
     Private Sub INDEX_START(ByVal s As String)
@@ -408,9 +408,9 @@ Public Class Fmain
     Private Sub HideToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideToolStripMenuItem.Click
         If Me.Disposing Then
         Else
-            Me.Hide()
             ShowIcon = False
             ShowInTaskbar = False
+            Me.Hide()
         End If
 
     End Sub

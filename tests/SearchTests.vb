@@ -134,17 +134,19 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Sub HideLeavesTheTrayIconThatShowsTheWindowWhereItWas()
+    Sub HideTakesTheWindowOffTheScreenAndTheTrayIconShowsItWhereItWas()
         Dim f = StartMain()
         Dim was = f.Location
+        ' Mono's own record of whether X shows the window; Visible can be False while it does.
+        Dim onScreen = Function() CBool(GetType(Form).Assembly.GetType("System.Windows.Forms.Hwnd").GetMethod("ObjectFromHandle").Invoke(Nothing, {f.Handle}).Mapped)
         f.HideToolStripMenuItem.PerformClick()
-        Assert.False(f.Visible Or f.ShowInTaskbar)
+        Assert.False(f.Visible Or f.ShowInTaskbar Or onScreen())
         Raise(f.NotifyIcon1, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        Pump(Function() f.Visible And f.Opacity = 1)
+        Pump(Function() f.Visible And f.Opacity = 1 And onScreen())
         Assert.True(f.ShowInTaskbar)
         Assert.Equal(was, f.Location)
 
         Raise(f.txtFile, "OnKeyDown", New KeyEventArgs(Keys.Escape))
-        Assert.False(f.Visible Or f.ShowInTaskbar)
+        Assert.False(f.Visible Or f.ShowInTaskbar Or onScreen())
     End Sub
 End Class
