@@ -31,14 +31,14 @@ Public Class Fmain
     Public EXTENSIVESEARCH As Boolean = False
     
     ''' <summary>
-    ''' Both text boxes are multiline, so pasted text can end in a line break. Only strings longer
-    ''' than one character are checked.
+    ''' Both text boxes are multiline, so pasted text can end in a line break, which is dropped
+    ''' whole. Only strings longer than one character are checked.
     ''' </summary>
     Private Function RemoveNewLine(ByVal s As String) As String
         ' dealing with texts that contain newline and the
         ' streamreader.line thing, to work with sqlite
         If (s.Length > 1) AndAlso (Mid(s, s.Length - 1, s.Length) = vbCrLf) Then
-            Return Mid(s, 1, s.Length - 1)
+            Return Mid(s, 1, s.Length - 2)
         Else
             Return s
         End If
@@ -74,11 +74,11 @@ Public Class Fmain
             If txtFolder.TextLength = 1 Then
                 strFolder = strFolder + ":\"
                 STR = strFolder + strFile
-            ElseIf Mid(txtFolder.Text, txtFolder.TextLength - 1, txtFolder.TextLength) = "\" Then
+            ElseIf Mid(txtFolder.Text, txtFolder.TextLength, 1) = "\" Then
                 STR = strFolder + strFile
             Else
                 strFolder = strFolder + "\"
-                STR = strFolder + "\" + strFile
+                STR = strFolder + strFile
             End If
             Me.Text = "Querying " + strFile + " in " + strFolder
             l.Items.Clear()
@@ -223,7 +223,7 @@ Public Class Fmain
                     'FOR POSSIBLE EXTENSIVE SEARCH
                     If EXTENSIVESEARCH Then
                         Dim q As Integer = InStr(1, strFile, ".", CompareMethod.Text)
-                        If Mid(strFile, q - 1, q - 1) = "*" Then
+                        If Mid(strFile, q - 1, 1) = "*" Then
                         Else
                             strFile = Mid(strFile, 1, q - 1) & "*" & Mid(strFile, q, strFile.Length)
                         End If
@@ -255,7 +255,7 @@ Public Class Fmain
                     'FOR POSSIBLE EXTENSIVE SEARCH
                     If EXTENSIVESEARCH Then
                         Dim q As Integer = InStr(1, strFile, ".", CompareMethod.Text)
-                        If Mid(strFile, q - 1, q - 1) = "*" Then
+                        If Mid(strFile, q - 1, 1) = "*" Then
                         Else
                             strFile = Mid(strFile, 1, q - 1) & "*" & Mid(strFile, q, strFile.Length)
                         End If

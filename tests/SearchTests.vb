@@ -25,7 +25,7 @@ Public Class SearchTests
     Sub NormalSearchListsExactlyTheMatchingFiles()
         Dim dir = NewFolder("a.txt", "b.log", "sub/c.txt", "report.doc", "reports", "old report.txt")
         Dim f = SearchIn(dir, "*.txt")
-        Assert.Contains("count: 3 ", f.Text)
+        Assert.Contains("count: 3 || " & dir & "\*.txt with", f.Text)
         Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
 
         f.txtFile.Text = "report"
@@ -33,6 +33,19 @@ Public Class SearchTests
         Assert.Equal("*report*.*", f.strFile)
         Pump(Function() f.Text.StartsWith("done in ["))
         Assert.Equal({dir & "/old report.txt", dir & "/report.doc", dir & "/reports"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+
+        ' A folder that already ends in "\" gets no second one.
+        f.txtFolder.Text = dir & "\"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Assert.EndsWith("|| " & dir & "\*report*.* with errors 0", f.Text)
+
+        ' A line break pasted at the end of either box is no part of the search.
+        f.txtFolder.Text = dir & vbCrLf
+        f.txtFile.Text = "*.txt" & vbCrLf
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
     End Sub
 
     <Fact>
