@@ -83,9 +83,11 @@ Public Class Fmain
             Me.Text = "Querying " + strFile + " in " + strFolder
             l.Items.Clear()
 
-            ' A new search_em_all control is created for every search and added to the form.
-            ' backySearcher hands STR to its BeginSearch on the UI thread, which touches this
-            ' form's list; the walk itself runs on the control's own thread.
+            ' A new search_em_all control is created for every search and added to the form, once
+            ' the walk of the previous one is stopped. backySearcher hands STR to its BeginSearch
+            ' on the UI thread, which touches this form's list; the walk itself runs on the
+            ' control's own thread.
+            If activeSearcher IsNot Nothing Then activeSearcher.StopSearch()
             activeSearcher = New TSM_searcher.search_em_all
             Me.Controls.Add(activeSearcher)
             ' RunWorkerAsync throws InvalidOperationException while backySearcher is still busy,
@@ -440,7 +442,7 @@ err:
     End Sub
 
     Private Sub StopSearchToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopSearchToolStripMenuItem.Click
-        activeSearcher.StopSearch()
+        If activeSearcher IsNot Nothing Then activeSearcher.StopSearch()
     End Sub
     Private Sub cpyAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cpyAdd.Click
         Try

@@ -65,6 +65,8 @@ Public Class SearchTests
     Sub StopSearchEndsALongWalkEarly()
         Dim all = Directory.GetFiles("/usr", "*.*", SearchOption.AllDirectories).Length
         Dim f = StartMain()
+        ' Before any search there is nothing to stop.
+        f.StopSearchToolStripMenuItem.PerformClick()
         f.txtFolder.Text = "/usr"
         f.txtFile.Text = "*.*"
         ' Stop is clicked 1 ms after the walk has started.
@@ -79,6 +81,43 @@ Public Class SearchTests
         Dim found = CInt(f.Text.Split({"count: "}, StringSplitOptions.None)(1).Split(" "c)(0))
         Assert.InRange(found, 0, all - 1)
         Assert.Equal(found, f.l.Items.Count)
+    End Sub
+
+    <Fact>
+    Sub ANewSearchStopsTheOneStillRunning()
+        Dim dir = NewFolder("a.txt")
+        Dim f = StartMain()
+        f.txtFolder.Text = "/usr"
+        f.txtFile.Text = "*.*"
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("starting") And Not f.backySearcher.IsBusy)
+        f.txtFolder.Text = dir
+        f.StartSearchToolStripMenuItem.PerformClick()
+        Pump(Function() f.Text.StartsWith("done in [") And f.Text.Contains(dir))
+        Wait(500)
+        Assert.Equal({dir & "/a.txt"}, f.l.Items.Cast(Of String)())
+    End Sub
+
+    <Fact>
+    Sub ASearchControlWalksWithTheCriteriaItWasLastGiven()
+        Dim dir = NewFolder("a.txt")
+        Dim dlls = Directory.GetFiles("/usr", "*.dll", SearchOption.AllDirectories)
+        Dim f = StartMain()
+        ' Asked before it has a window, the control searches once the window is made.
+        Dim early As New Global.TheSearcher.TSM_searcher.search_em_all
+        early.BeginSearch(dir & "\*.txt")
+        early.CreateControl()
+        Pump(Function() f.Text.StartsWith("done in ["))
+        Assert.Equal({dir & "/a.txt"}, f.l.Items.Cast(Of String)())
+
+        ' New criteria during a walk start it again; the aborted walk's end leaves the new one be.
+        Dim searcher As New Global.TheSearcher.TSM_searcher.search_em_all
+        f.Controls.Add(searcher)
+        searcher.BeginSearch("/usr\*.none")
+        Wait(10)
+        searcher.SearchCriteria = "/usr\*.dll"
+        Pump(Function() searcher.IsDisposed)
+        Assert.Equal(dlls.OrderBy(Function(s) s), f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
     End Sub
 
     <Fact>

@@ -31,6 +31,8 @@ Public Class search_em_all
     Private _searchCriteria As String
     Private _searching As [Boolean]
     Private _deferSearch As [Boolean]
+    ' Completions still to come from walks that SearchCriteria aborted to start again.
+    Private _abortedForRestart As Integer
 
     Private _fileListDelegate As New FileListDelegate(AddressOf AddFiles)
     Private _onSearchComplete As New EventHandler(AddressOf OnSearchComplete)
@@ -45,6 +47,7 @@ Public Class search_em_all
             Dim wasSearching As [Boolean] = Searching
             If wasSearching Then
                 StopSearch()
+                _abortedForRestart += 1
             End If
             _searchCriteria = Value
             If wasSearching Then
@@ -96,8 +99,8 @@ Public Class search_em_all
         If Searching Then
             Return
         End If
+        Me._searchCriteria = str
         If Me.IsHandleCreated Then
-            Me._searchCriteria = str
             ' If the window handle isn't created yet, calling BeginInvoke might throw an exception.
             ' Instead, don't start the search now but set a flag. The search will be begun in the 
             ' OnHandleCreated method.
@@ -142,6 +145,11 @@ Public Class search_em_all
 
         ' Make the GUI immediately available to accept more user input
         Fmain.l.EndUpdate()
+        ' A walk aborted by SearchCriteria ends here; the control goes on with the new walk.
+        If _abortedForRestart > 0 Then
+            _abortedForRestart -= 1
+            Return
+        End If
         ' getcount and errorCounts are read for the title before they are reset below.
         Fmain.Text = "done in [" & CStr(watch.ElapsedMilliseconds / 1000) & " s], count: " & CStr(Me.getcount) & " || " & _searchCriteria & " with errors " & Me.errorCounts
 
@@ -193,7 +201,7 @@ Public Class search_em_all
             ' A folder was encountered for which the current user doesn't have 
             ' access rights but execution can continue without it.
             Exit sub
-        Catch e As IO.DirectoryNotFoundException
+        Catch e As IO.IOException
             Exit Sub
         End Try
 

@@ -138,8 +138,8 @@ Public Class sqlite
             Return
         End If
 
+        Me._searchCriteria = str
         If Me.IsHandleCreated Then
-            Me._searchCriteria = str
             ' If the window handle isn't created yet, calling BeginInvoke might throw an exception.
             ' Instead, don't start the search now but set a flag. The search will be begun in the 
             ' OnHandleCreated method.
@@ -280,7 +280,7 @@ Public Class sqlite
             ' A folder was encountered for which the current user doesn't have 
             ' access rights but execution can continue without it.
             Exit sub
-        Catch e As IO.DirectoryNotFoundException
+        Catch e As IO.IOException
             Exit Sub
         End Try
 
