@@ -471,10 +471,9 @@ err:
     Private Sub cpyFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cpyFile.Click
         Try
             If l.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
-                copyDiolog.ShowDialog()
-                If copyDiolog.FileName <> "" Then
+                If copyDiolog.ShowDialog() = DialogResult.OK Then
                     str_copyFile = copyDiolog.FileName
-                    bckCopy.RunWorkerAsync()
+                    bckCopy.RunWorkerAsync(usercomm.Text)
                 End If
             End If
         Catch ex As Exception
@@ -482,13 +481,17 @@ err:
         End Try
     End Sub
     Private Sub bckCopy_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bckCopy.DoWork
-        ' Runs on the worker thread. The source is read from usercomm.Text and the target is the
-        ' name picked in copyDiolog.
-        FileCopy(usercomm.Text, str_copyFile)
+        ' Runs on the worker thread. The source is the path usercomm.Text held when Copy was
+        ' clicked and the target is the name picked in copyDiolog.
+        FileCopy(e.Argument, str_copyFile)
     End Sub
 
     Private Sub bckCopy_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bckCopy.RunWorkerCompleted
-        NotifyIcon1.ShowBalloonTip(1000, "Copy File", "File copied." + vbCrLf + "New file is:" + vbCrLf + str_copyFile, ToolTipIcon.Info)
+        If e.Error Is Nothing Then
+            NotifyIcon1.ShowBalloonTip(1000, "Copy File", "File copied." + vbCrLf + "New file is:" + vbCrLf + str_copyFile, ToolTipIcon.Info)
+        Else
+            NotifyIcon1.ShowBalloonTip(1000, "Copy File", e.Error.Message, ToolTipIcon.Error)
+        End If
         Beep()
     End Sub
 

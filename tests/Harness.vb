@@ -78,10 +78,12 @@ Public MustInherit Class OnThePc
 
     ''' <summary>
     ''' Answers each message box that shows from now on with the named button, and each file dialog
-    ''' with fileName. The list collects the messages' texts.
+    ''' with fileName, or with Cancel where fileName is Nothing. The list collects the messages'
+    ''' texts. A new call replaces the earlier answers.
     ''' </summary>
     Protected Function Answer(ByVal button As String, Optional ByVal dialog As FileDialog = Nothing, Optional ByVal fileName As String = "") As List(Of String)
         Dim seen As New List(Of String)
+        timers.ForEach(Sub(earlier) earlier.Stop())
         Dim t As New Timer With {.Interval = 100}
         timers.Add(t)
         AddHandler t.Tick, Sub()
@@ -91,8 +93,12 @@ Public MustInherit Class OnThePc
                                        CType(Field(form, "buttons"), Button()).First(Function(b) b IsNot Nothing AndAlso b.Text = button).PerformClick()
                                        Exit For
                                    ElseIf dialog IsNot Nothing AndAlso form.GetType().Name = "DialogForm" Then
-                                       Field(dialog, "fileNameComboBox").Text = fileName
-                                       Field(dialog, "openSaveButton").PerformClick()
+                                       If fileName Is Nothing Then
+                                           Field(dialog, "cancelButton").PerformClick()
+                                       Else
+                                           Field(dialog, "fileNameComboBox").Text = fileName
+                                           Field(dialog, "openSaveButton").PerformClick()
+                                       End If
                                        Exit For
                                    End If
                                Next

@@ -152,6 +152,22 @@ Public Class SearchTests
         Pump(Function() copied)
         Assert.Equal("a.txt", File.ReadAllText(dir & "/copy.txt"))
 
+        ' Cancel copies nothing, though an earlier copy chose a target.
+        File.Delete(dir & "/copy.txt")
+        Answer("OK", f.copyDiolog, Nothing)
+        f.cpyFile.PerformClick()
+        Assert.False(f.bckCopy.IsBusy)
+        Assert.False(File.Exists(dir & "/copy.txt"))
+
+        ' A copy that fails says why, not that the file was copied.
+        AddHandler f.copyDiolog.FileOk, Sub() File.Delete(dir & "/a.txt")
+        Answer("OK", f.copyDiolog, dir & "/copy.txt")
+        copied = False
+        f.cpyFile.PerformClick()
+        Pump(Function() copied)
+        Dim balloons = Application.OpenForms.Cast(Of Form)().Where(Function(b) b.GetType().Name = "BalloonWindow").Select(Function(b) b.Text)
+        Assert.Contains(balloons, Function(b) b.Contains(dir & "/a.txt") And Not b.StartsWith("File copied."))
+
         f.ClearToolStripMenuItem.PerformClick()
         Assert.Empty(f.l.Items)
     End Sub
