@@ -542,15 +542,17 @@ err:
                             SQLiteInsertCommand.ExecuteNonQuery()
                         End If
                     Next
-                    ' The queue is emptied only when every insert succeeded. The Finally below
-                    ' still commits the rows inserted before a failure.
-                    toBePushedToIndex.RemoveRange(0, toBePushedToIndex.Count)
-                Catch e As Exception
-                Finally
+                    ' The rows are committed and the queue emptied only when every insert succeeded;
+                    ' after a failure nothing is written and the queue is kept for the next push.
                     SQLiteTransaction.Commit()
+                    toBePushedToIndex.RemoveRange(0, toBePushedToIndex.Count)
+                    usercomm.Text = "Updated."
+                Catch e As Exception
+                    SQLiteTransaction.Rollback()
+                    usercomm.Text = "Index not updated: " & e.Message
+                Finally
                     SQLiteTransaction.Dispose()
                     SQLiteConnection.Close()
-                    usercomm.Text = "Updated."
                 End Try
             Catch ex As Exception
 

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Data.SQLite
 
 Public Class IndexTests
     Inherits OnThePc
@@ -66,5 +67,42 @@ Public Class IndexTests
         Pump(Function() ReadIndex().Contains(dir & "/fresh.txt"), 15)
         Wait(6000)
         Assert.Equal({dir & "/fresh.txt"}, ReadIndex())
+    End Sub
+
+    <Fact>
+    Sub APushThatFailsPartWayWritesNothingAndKeepsTheQueue()
+        MakeIndex()
+        Using cn As New SQLiteConnection("Data Source=" & dbFile & ";")
+            cn.Open()
+            Call New SQLiteCommand("create trigger refuse before insert on files when new.path like '%b.txt' begin select raise(abort, 'refused'); end", cn).ExecuteNonQuery()
+        End Using
+        Dim f = StartMain()
+        f.toBePushedToIndex.AddRange({"/a.txt", "/b.txt"})
+        f.pushIntoIndex()
+        Assert.Empty(ReadIndex())
+        Assert.Equal({"/a.txt", "/b.txt"}, f.toBePushedToIndex)
+        Assert.Contains("refused", f.usercomm.Text)
+    End Sub
+
+    <Fact>
+    Sub AnInsertThatFailsWhileIndexingListsItsError()
+        Dim f = StartMain()
+        Dim indexer As New Global.TheSearcher.TSM_searcher.sqlite
+        indexer.createdb()
+        Using cn As New SQLiteConnection("Data Source=" & dbFile & ";")
+            cn.Open()
+            Call New SQLiteCommand("drop table files", cn).ExecuteNonQuery()
+        End Using
+        indexer.GetType().GetMethod("AddFiles", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(indexer, {New String() {"/a.txt"}, 0, 1})
+        Assert.Contains("no such table: files", f.l.Items.Cast(Of String)().Single())
+    End Sub
+
+    <Fact>
+    Sub AReadOfAMissingIndexSaysSoOnTheMainWindow()
+        Dim f = StartMain()
+        Dim reader As New Global.TheSearcher.TSM_searcher.dbreader
+        f.Controls.Add(reader)
+        reader.readDB("%")
+        Pump(Function() f.usercomm.Text = "Index not found. Please create a new one.")
     End Sub
 End Class

@@ -26,7 +26,7 @@ Namespace TSM_searcher
 
             If File.Exists(fileName) Then
                 Dim srcommand As SQLiteCommand
-                Dim srreader As SQLiteDataReader
+                Dim srreader As SQLiteDataReader = Nothing
                 Dim connectString As String = "Data Source=" & fileName & ";"
 
                 stp = New Stopwatch
@@ -47,13 +47,12 @@ Namespace TSM_searcher
                 ' meaning. SQLite LIKE ignores ASCII case by default.
                 srcommand.Parameters.AddWithValue("@query", query)
 
-                srreader = srcommand.ExecuteReader
-
                 Dim count As Long = 0
 
 
                 Try 'lettura dati
 
+                    srreader = srcommand.ExecuteReader
                     While srreader.Read
                         lst.Add(srreader.GetString(0))
 
@@ -64,13 +63,14 @@ Namespace TSM_searcher
                     BeginInvoke(_fileListDelegate, New Object() {lst.ToArray(), 0, lst.Count})
                 Finally
 
-                    srreader.Close()
+                    If srreader IsNot Nothing Then srreader.Close()
                     cn.Close()
 
                 End Try
 
             Else
-                Fmain.usercomm.Text = "Index not found. Please create a new one."
+                ' This runs on the reading thread, so the message goes to the main window's thread.
+                BeginInvoke(New MethodInvoker(Sub() Fmain.usercomm.Text = "Index not found. Please create a new one."))
             End If
 
         End Sub
@@ -99,6 +99,8 @@ Namespace TSM_searcher
             stp.Stop()
 
             Fmain.Text = "Search Complete: " & CStr(stp.ElapsedMilliseconds / 1000) & "s, found: " & lst.Count & " elements."
+            ' Each index search adds a new reader to Fmain; this one's work is done.
+            Me.Dispose()
 
         End Sub
 

@@ -29,9 +29,10 @@ Public Class sqlite
     Private _fileListDelegate As New FileListDelegate(AddressOf AddFiles)
     Private _onSearchComplete As New EventHandler(AddressOf OnSearchComplete)
 
-    Dim strfiles() As String
+    Dim strfiles() As String = {}
     Dim strfilescount As Long
     Dim threadcount As Integer
+    Dim finishedthreads As Integer
 
     Dim cn As SQLiteConnection
     Dim cmd As SQLiteCommand
@@ -182,7 +183,7 @@ Public Class sqlite
 
     ''' <summary>
     ''' This runs once for each drive thread that finishes. The progress bar advances every time,
-    ''' but commit, close and the final report happen only when no drive thread is alive.
+    ''' but commit, close and the final report happen only once every drive thread has posted it.
     ''' </summary>
     Private Overloads Sub OnSearchComplete(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -199,17 +200,10 @@ Public Class sqlite
         End Try
 
         ' controllo stato thread
-        Dim test_thread As Boolean = True
-
-        ' The last slot of thrd is never assigned, and the Try skips it.
-        For p = 0 To thrd.Count - 1
-            Try
-                If thrd(p).IsAlive = True Then
-                    test_thread = False
-                End If
-            Catch ex As Exception
-            End Try
-        Next
+        ' A thread posts this as its last step and may still be alive here, so the posts are
+        ' counted: threadcount - 1 threads were started.
+        finishedthreads += 1
+        Dim test_thread As Boolean = (finishedthreads = threadcount - 1)
 
         If test_thread Then
 
