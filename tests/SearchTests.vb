@@ -35,16 +35,11 @@ Public Class SearchTests
         Assert.Equal({dir & "/old report.txt", dir & "/report.doc", dir & "/reports"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
 
         ' A folder that already ends in "\" gets no second one.
-        f.txtFolder.Text = dir & "\"
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        SearchIn(dir & "\", "report")
         Assert.EndsWith("|| " & dir & "\*report*.* with errors 0", f.Text)
 
         ' A line break pasted at the end of either box is no part of the search.
-        f.txtFolder.Text = dir & vbCrLf
-        f.txtFile.Text = "*.txt" & vbCrLf
-        f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.Text.StartsWith("done in ["))
+        SearchIn(dir & vbCrLf, "*.txt" & vbCrLf)
         Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
     End Sub
 
