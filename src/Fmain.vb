@@ -190,7 +190,7 @@ Public Class Fmain
         Next
         Return st
     End Function
-    Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioIndex.CheckedChanged
+    Private Sub radioIndex_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioIndex.CheckedChanged
         'selecting the index checkbox. If there is no indexDB
         'file then it disabled
         If radioIndex.Checked = True Then
@@ -282,7 +282,7 @@ Public Class Fmain
         Return True
 
     End Function
-    Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioActive.CheckedChanged
+    Private Sub radioActive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles radioActive.CheckedChanged
         If radioActive.Checked Then
             txtFolder.Enabled = True
             txtFolder.Focus()

@@ -12,7 +12,7 @@ Public Class frmIndexer
     Public wat As New Stopwatch
     Dim indexer As sqlite
     Public indexed As Boolean = False
-    Private Sub indexer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmIndexer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If MsgBox("Do you want to create a new index?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
             indexer = New sqlite()
@@ -43,7 +43,7 @@ Public Class frmIndexer
         Me.can_ind.Enabled = False
     End Sub
 
-    Private Sub b_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bckINdexer.DoWork
+    Private Sub bckINdexer_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bckINdexer.DoWork
         ' Runs on the worker thread, so it must not touch form controls directly: BeginSearch,
         ' which touches Fmain's list and title, runs on the UI thread and starts the walk.
         indexer.Invoke(New Action(Of String)(AddressOf indexer.BeginSearch), "*.*")
