@@ -26,7 +26,7 @@ Public Class Fmain
     Dim n(3) As Integer 'for sniffer ff format with w in it
     Dim loc As Point
     Dim indexloaded As Boolean = False
-    Dim Sniff() As ff
+    Dim Sniff() As frmDriveWatcher
     Dim toWatch As Boolean = True
     Public EXTENSIVESEARCH As Boolean = False
     
@@ -108,14 +108,14 @@ Public Class Fmain
         tmrPushToIndex.Interval = 5000
         If toWatch Then
             Dim i As Integer
-            ' One ff is created for each drive that is both ready and fixed. Sniff grows by one
-            ' each time, so i counts matching drives only and Sniff has no gaps. path gets the
-            ' drive root, e.g. "C:\".
+            ' One frmDriveWatcher is created for each drive that is both ready and fixed. Sniff
+            ' grows by one each time, so i counts matching drives only and Sniff has no gaps. path
+            ' gets the drive root, e.g. "C:\".
             For drv = 0 To My.Computer.FileSystem.Drives.Count - 1
                 Try
                     If My.Computer.FileSystem.Drives(drv).IsReady And My.Computer.FileSystem.Drives(drv).DriveType = IO.DriveType.Fixed Then
                         ReDim Preserve Sniff(i)
-                        Sniff(i) = New ff
+                        Sniff(i) = New frmDriveWatcher
                         Sniff(i).path = My.Computer.FileSystem.Drives(drv).Name
                         Sniff(i).Show()
                         i += 1

@@ -8,7 +8,7 @@ Public Class SearchTests
         Dim dir = NewFolder()
         Dim f = StartMain()
         Assert.False(f.radioIndex.Enabled)
-        Dim watcher = Application.OpenForms.OfType(Of Global.TheSearcher.ff)().Single()
+        Dim watcher = Application.OpenForms.OfType(Of Global.TheSearcher.frmDriveWatcher)().Single()
         Assert.Equal("/", watcher.path)
         Pump(Function() Not watcher.Visible)
         Assert.False(watcher.ShowInTaskbar)

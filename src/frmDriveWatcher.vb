@@ -3,20 +3,20 @@
 ''' shows it. The form stays out of sight; each file created under path, subfolders included, is
 ''' queued in Fmain.toBePushedToIndex unless the indexer is rebuilding db.tsm.
 ''' </summary>
-Public Class ff
+Public Class frmDriveWatcher
     Public path As String
 
-    Private Sub ff_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmDriveWatcher_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The handle exists from here on, so the watcher's events reach the UI thread's Fmain.
         watcher.Path = path
         watcher.EnableRaisingEvents = True
     End Sub
 
-    Private Sub ff_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+    Private Sub frmDriveWatcher_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Me.Hide()
     End Sub
 
-    Private Sub ff_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub frmDriveWatcher_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         watcher.Dispose()
     End Sub
 

@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class ff
+Partial Class frmDriveWatcher
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -32,11 +32,11 @@ Partial Class ff
         Me.watcher.NotifyFilter = System.IO.NotifyFilters.FileName
         Me.watcher.SynchronizingObject = Me
         '
-        'ff
+        'frmDriveWatcher
         '
         Me.ClientSize = New System.Drawing.Size(0, 0)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
-        Me.Name = "ff"
+        Me.Name = "frmDriveWatcher"
         Me.Opacity = 0
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
