@@ -10,12 +10,12 @@ Public Class frmIndexer
     Private Event searchcomp As EventHandler
     Public Event searchcomplete As EventHandler
     Public wat As New Stopwatch
-    Dim indexer As sqlite
+    Dim indexer As dbindexer
     Public indexed As Boolean = False
     Private Sub frmIndexer_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If MsgBox("Do you want to create a new index?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
 
-            indexer = New sqlite()
+            indexer = New dbindexer()
             ' Adding it to Controls makes the form dispose it along with the window.
             Me.Controls.Add(indexer)
             If Not Me.bckINdexer.IsBusy Then

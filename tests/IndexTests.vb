@@ -87,7 +87,7 @@ Public Class IndexTests
     <Fact>
     Sub AnInsertThatFailsWhileIndexingListsItsError()
         Dim f = StartMain()
-        Dim indexer As New Global.TheSearcher.TSM_searcher.sqlite
+        Dim indexer As New Global.TheSearcher.TSM_searcher.dbindexer
         indexer.createdb()
         Using cn As New SQLiteConnection("Data Source=" & dbFile & ";")
             cn.Open()

@@ -1,5 +1,5 @@
 Namespace TSM_searcher
-Partial Class sqlite
+Partial Class dbindexer
     Inherits System.Windows.Forms.Control
 
     'NOTA: la procedura che segue è richiesta da Progettazione componenti

@@ -6,7 +6,7 @@ Namespace TSM_searcher
 ''' Control that builds the index. It recreates the database, starts one worker per ready drive,
 ''' inserts every path found inside one transaction, and commits once all workers have finished.
 ''' </summary>
-Public Class sqlite
+Public Class dbindexer
     Inherits Control
 
 
