@@ -143,7 +143,7 @@ Public Class Fmain
             setstrings()
             Me.Text = "Searching..."
             If radioIndex.Checked = True Then
-                INDEX_START(removechars(strFile))
+                INDEX_START(toLikePattern(strFile))
             ElseIf radioActive.Checked = True Then
                 NORMAL_START()
             End If
@@ -177,7 +177,7 @@ Public Class Fmain
     ''' "?" becomes "_", so "*rep?rt.*" becomes "%rep_rt.%". A "%" or "_" typed by the user passes
     ''' through unchanged and also acts as a wildcard.
     ''' </summary>
-    Private Function removechars(ByVal s As String) As String
+    Private Function toLikePattern(ByVal s As String) As String
         Dim st As String = ""
         For ss = 1 To s.Length 'kasazeis me % kai me _ ( * -> % , ? -> _)
             If Mid(s, ss, 1) = "*" Then
@@ -367,7 +367,7 @@ Public Class Fmain
         setstrings()
         Me.Text = "Searching..."
         If radioIndex.Checked = True Then
-            INDEX_START(removechars(strFile))
+            INDEX_START(toLikePattern(strFile))
         ElseIf radioActive.Checked = True Then
             NORMAL_START()
         End If
