@@ -296,17 +296,17 @@ Public Class Fmain
 
     End Sub
     ''' <summary>
-    ''' a is the opacity in percent. It rises by 10 on each 25 ms tick, so the fade-in ends after 10
-    ''' ticks, about 250 ms, and a is reset for the next fade.
+    ''' fadePercent is the opacity in percent. It rises by 10 on each 25 ms tick, so the fade-in
+    ''' ends after 10 ticks, about 250 ms, and fadePercent is reset for the next fade.
     ''' </summary>
-    Dim a As Integer
+    Dim fadePercent As Integer
     Private Sub tmrVisualEffects_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrVisualEffects.Tick
         'Visual Fade Effects-on-Off
-        Opacity = a / 100
-        a += 10
-        If a >= 100 Then
+        Opacity = fadePercent / 100
+        fadePercent += 10
+        If fadePercent >= 100 Then
             tmrVisualEffects.Stop()
-            a = 0
+            fadePercent = 0
             tmrVisualEffects.Enabled = False
             Opacity = 1
         End If
