@@ -102,9 +102,7 @@ Public Class Fmain
         ' ProgramFiles(0) is the first character of the path, so windir holds only the drive
         ' letter, e.g. "C" for "C:\Program Files".
         windir = My.Computer.FileSystem.SpecialDirectories.ProgramFiles(0)
-        ' Only the last assignment takes effect, so the timer ticks every 5000 ms instead of the
-        ' designer's 60000.
-        tmrPushToIndex.Interval = 300000
+        ' The timer ticks every 5000 ms instead of the designer's 60000.
         tmrPushToIndex.Interval = 5000
         If toWatch Then
             Dim i As Integer

@@ -31,15 +31,10 @@ Public Class Frmcbobox
         Dim p As String = Me.txtSearch.Text.Trim.ToLower
         Try
 
-
-            Dim co As Integer = 0
             ' Blank or whitespace-only input leaves the previous results and title in place
             ' instead of clearing them.
             If Not p = "" Then
                 Me.l.Items.Clear()
-                Dim c As String = ""
-                Dim s As New Stopwatch()
-                s.Start()
                 ' Suspends repainting while items are added, so large result sets draw once at
                 ' EndUpdate.
                 Me.l.BeginUpdate()
@@ -53,7 +48,6 @@ Public Class Frmcbobox
                     End If
                 Next
                 Me.l.EndUpdate()
-                s.Stop()
                 Me.Text = "Search with-in search: Showing " & Me.l.Items.Count & " elements."
 
             End If

@@ -154,7 +154,7 @@ Public Class dbindexer
 
             _searching = True
             watch.Start()
-            Fmain.Text = "starting || " & CStr(watch.ElapsedMilliseconds / 1000) & " "
+            Fmain.Text = "starting || " & watch.ElapsedMilliseconds / 1000 & " "
 
         Else
             _deferSearch = True
@@ -193,7 +193,7 @@ Public Class dbindexer
 
             ' Progress errors are ignored so the completion check below still runs.
             frmIndexer.pbar.Value += 1
-            frmIndexer.l.Text = "Indexed: " & CStr(frmIndexer.pbar.Value) & " drives of total " & CStr(frmIndexer.pbar.Maximum)
+            frmIndexer.l.Text = "Indexed: " & frmIndexer.pbar.Value & " drives of total " & frmIndexer.pbar.Maximum
 
         Catch ex As Exception
 
@@ -203,9 +203,8 @@ Public Class dbindexer
         ' A thread posts this as its last step and may still be alive here, so the posts are
         ' counted: threadcount - 1 threads were started.
         finishedthreads += 1
-        Dim test_thread As Boolean = (finishedthreads = threadcount - 1)
 
-        If test_thread Then
+        If finishedthreads = threadcount - 1 Then
 
             ' ripristinamento aggiornamento lista
             Fmain.l.EndUpdate()
@@ -217,11 +216,10 @@ Public Class dbindexer
             cn.Close()
 
             watch.Stop()
-            Fmain.usercomm.Text = "Indexed in " & CStr((watch.ElapsedMilliseconds / 1000)) & "s ,files count: " & CStr(getcount) & " with errors " & CStr(errorCounts)
+            Fmain.usercomm.Text = "Indexed in " & watch.ElapsedMilliseconds / 1000 & "s ,files count: " & getcount & " with errors " & errorCounts
             frmIndexer.l.Text = "Indexed all drives: " & (watch.ElapsedMilliseconds / 1000) & "s"
-            ' Assigning Nothing to a Long sets it to 0.
-            getcount = Nothing
-            errorCounts = Nothing
+            getcount = 0
+            errorCounts = 0
 
             ' threadcount includes the empty entry after the final comma, so threadcount - 2 is
             ' the last assigned index.
@@ -281,7 +279,6 @@ Public Class dbindexer
 
         Dim fileIndex As Integer
         Dim fileCount As Integer
-        Dim asyncResult As IAsyncResult
 
         fileIndex = 0
         While (fileIndex < files.Length)
@@ -290,7 +287,7 @@ Public Class dbindexer
                 fileCount = files.Length - fileIndex
             End If
 
-            asyncResult = BeginInvoke(_fileListDelegate, New Object() {files, fileIndex, fileCount})
+            BeginInvoke(_fileListDelegate, New Object() {files, fileIndex, fileCount})
 
             fileIndex += fileCount
         End While
@@ -341,9 +338,6 @@ Public Class dbindexer
         ' three elements, so only Count - 2 of them start threads.
         Dim strdrives() As String = alldrives.Split(",")
 
-        alldrives = ""
-
-        Dim dr As String = ""
         ' This gives drivescounter + 1 slots, one more than the number of threads started.
         ReDim thrd(drivescounter)
         threadcount = strdrives.Count

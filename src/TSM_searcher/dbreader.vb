@@ -47,9 +47,6 @@ Namespace TSM_searcher
                 ' meaning. SQLite LIKE ignores ASCII case by default.
                 srcommand.Parameters.AddWithValue("@query", query)
 
-                Dim count As Long = 0
-
-
                 Try 'lettura dati
 
                     srreader = srcommand.ExecuteReader
@@ -98,7 +95,7 @@ Namespace TSM_searcher
             Fmain.l.EndUpdate()
             stp.Stop()
 
-            Fmain.Text = "Search Complete: " & CStr(stp.ElapsedMilliseconds / 1000) & "s, found: " & lst.Count & " elements."
+            Fmain.Text = "Search Complete: " & stp.ElapsedMilliseconds / 1000 & "s, found: " & lst.Count & " elements."
             ' Each index search adds a new reader to Fmain; this one's work is done.
             Me.Dispose()
 

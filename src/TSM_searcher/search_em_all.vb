@@ -113,7 +113,7 @@ Public Class search_em_all
 
             watch.Reset()
             watch.Start()
-            Fmain.Text = "starting || " & CStr(watch.ElapsedMilliseconds / 1000)
+            Fmain.Text = "starting || " & watch.ElapsedMilliseconds / 1000
 
         Else
             _deferSearch = True
@@ -151,7 +151,7 @@ Public Class search_em_all
             Return
         End If
         ' getcount and errorCounts are read for the title before they are reset below.
-        Fmain.Text = "done in [" & CStr(watch.ElapsedMilliseconds / 1000) & " s], count: " & CStr(Me.getcount) & " || " & _searchCriteria & " with errors " & Me.errorCounts
+        Fmain.Text = "done in [" & watch.ElapsedMilliseconds / 1000 & " s], count: " & Me.getcount & " || " & _searchCriteria & " with errors " & Me.errorCounts
 
         populateARR()
         Me.getcount = 0
@@ -208,7 +208,6 @@ Public Class search_em_all
 
         Dim fileIndex As Integer
         Dim fileCount As Integer
-        Dim asyncResult As IAsyncResult
 
         fileIndex = 0
         ' The files go out in batches of 20. With 45 files, the batches are (0,20), (20,20) and
@@ -221,7 +220,7 @@ Public Class search_em_all
 
             ' BeginInvoke queues the batch without waiting. Every batch shares the same files
             ' array.
-            asyncResult = BeginInvoke(_fileListDelegate, New Object() {files, fileIndex, fileCount})
+            BeginInvoke(_fileListDelegate, New Object() {files, fileIndex, fileCount})
 
             fileIndex += fileCount
         End While
