@@ -43,7 +43,7 @@ Partial Class Fmain
         Me.CreateNewIndexToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HideToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ClearToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.l = New System.Windows.Forms.ListBox()
+        Me.lstResults = New System.Windows.Forms.ListBox()
         Me.listContxtMnu = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.opnFolder = New System.Windows.Forms.ToolStripMenuItem()
         Me.cpyAdd = New System.Windows.Forms.ToolStripMenuItem()
@@ -206,18 +206,18 @@ Partial Class Fmain
         Me.ClearToolStripMenuItem.Size = New System.Drawing.Size(78, 24)
         Me.ClearToolStripMenuItem.Text = "Clear list"
         '
-        'l
+        'lstResults
         '
-        Me.l.ContextMenuStrip = Me.listContxtMnu
-        Me.l.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.l.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.l.FormattingEnabled = True
-        Me.l.HorizontalScrollbar = True
-        Me.l.ItemHeight = 16
-        Me.l.Location = New System.Drawing.Point(0, 0)
-        Me.l.Name = "l"
-        Me.l.Size = New System.Drawing.Size(905, 276)
-        Me.l.TabIndex = 12
+        Me.lstResults.ContextMenuStrip = Me.listContxtMnu
+        Me.lstResults.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lstResults.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lstResults.FormattingEnabled = True
+        Me.lstResults.HorizontalScrollbar = True
+        Me.lstResults.ItemHeight = 16
+        Me.lstResults.Location = New System.Drawing.Point(0, 0)
+        Me.lstResults.Name = "lstResults"
+        Me.lstResults.Size = New System.Drawing.Size(905, 276)
+        Me.lstResults.TabIndex = 12
         '
         'listContxtMnu
         '
@@ -260,7 +260,7 @@ Partial Class Fmain
         '
         'pnl
         '
-        Me.pnl.Controls.Add(Me.l)
+        Me.pnl.Controls.Add(Me.lstResults)
         Me.pnl.Controls.Add(Me.usercomm)
         Me.pnl.Dock = System.Windows.Forms.DockStyle.Fill
         Me.pnl.Location = New System.Drawing.Point(0, 119)
@@ -317,7 +317,7 @@ Partial Class Fmain
     Friend WithEvents tmrVisualEffects As System.Windows.Forms.Timer
     Friend WithEvents bkwIndexUPDTR As System.ComponentModel.BackgroundWorker
     Friend WithEvents grpbx As System.Windows.Forms.GroupBox
-    Friend WithEvents l As System.Windows.Forms.ListBox
+    Friend WithEvents lstResults As System.Windows.Forms.ListBox
     Friend WithEvents backySearcher As System.ComponentModel.BackgroundWorker
     Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
     Friend WithEvents StartSearchToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

@@ -81,7 +81,7 @@ Public Class Fmain
                 STR = strFolder + strFile
             End If
             Me.Text = "Querying " + strFile + " in " + strFolder
-            l.Items.Clear()
+            lstResults.Items.Clear()
 
             ' A new search_em_all control is created for every search and added to the form, once
             ' the walk of the previous one is stopped. backySearcher hands STR to its BeginSearch
@@ -155,7 +155,7 @@ Public Class Fmain
     Private Sub INDEX_START(ByVal s As String)
         If My.Computer.FileSystem.FileExists(dbFileName) = True Then
 
-            l.Items.Clear()
+            lstResults.Items.Clear()
             ' Pending paths are written first so the query below already sees them.
             pushIntoIndex()
             Dim reader As New TSM_searcher.dbreader
@@ -380,9 +380,9 @@ Public Class Fmain
         Try
             If radioActive.Checked = True Then
                 If activeSearcher.searchdone = True Then
-                    ReDim searchWithinArr(l.Items.Count - 1)
-                    For i = 0 To l.Items.Count - 1
-                        searchWithinArr(i) = l.Items(i).ToString.ToLower
+                    ReDim searchWithinArr(lstResults.Items.Count - 1)
+                    For i = 0 To lstResults.Items.Count - 1
+                        searchWithinArr(i) = lstResults.Items(i).ToString.ToLower
                     Next
                 End If
                 ' Gives Frmcbobox half the form width, centred horizontally at mid height. For
@@ -391,10 +391,10 @@ Public Class Fmain
                 Frmcbobox.Left = Me.Left + (Me.Width / 4)
                 Frmcbobox.Top = (Me.Top + (Me.Height / 2))
                 Frmcbobox.Show()
-            ElseIf radioIndex.Checked = True And l.Items.Count > 0 Then
-                ReDim searchWithinArr(l.Items.Count - 1)
-                For i = 0 To l.Items.Count - 1
-                    searchWithinArr(i) = l.Items(i).ToString.ToLower
+            ElseIf radioIndex.Checked = True And lstResults.Items.Count > 0 Then
+                ReDim searchWithinArr(lstResults.Items.Count - 1)
+                For i = 0 To lstResults.Items.Count - 1
+                    searchWithinArr(i) = lstResults.Items(i).ToString.ToLower
                 Next
                 Frmcbobox.Width = (Me.Width / 2)
                 Frmcbobox.Left = Me.Left + (Me.Width / 4)
@@ -415,22 +415,22 @@ Public Class Fmain
 
     End Sub
 
-    Private Sub l_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles l.Click
+    Private Sub lstResults_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstResults.Click
         Try
-            If l.Items.Count > 0 Then
-                usercomm.Text = l.SelectedItem.ToString
+            If lstResults.Items.Count > 0 Then
+                usercomm.Text = lstResults.SelectedItem.ToString
             End If
         Catch ex As Exception
 
         End Try
     End Sub
 
-    Private Sub l_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles l.DoubleClick
+    Private Sub lstResults_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstResults.DoubleClick
         ' Process.Start throws when no application is associated with the file type, and On Error
         ' turns that into the message below. An empty selection ends up there too.
         On Error GoTo err
-        If My.Computer.FileSystem.FileExists(l.SelectedItem.ToString) Then
-            Process.Start(l.SelectedItem.ToString)
+        If My.Computer.FileSystem.FileExists(lstResults.SelectedItem.ToString) Then
+            Process.Start(lstResults.SelectedItem.ToString)
         Else
             MsgBox("This file doesn't exists")
         End If
@@ -444,12 +444,12 @@ err:
     End Sub
     Private Sub cpyAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cpyAdd.Click
         Try
-            ' usercomm.Text holds the path set by l_Click, so these actions only run after a click
-            ' has put an existing file there.
-            If l.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
+            ' usercomm.Text holds the path set by lstResults_Click, so these actions only run after a
+            ' click has put an existing file there.
+            If lstResults.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
                 Clipboard.Clear()
-                Clipboard.SetText(l.SelectedItem.ToString)
-                usercomm.Text = "Address copied: " + l.SelectedItem.ToString
+                Clipboard.SetText(lstResults.SelectedItem.ToString)
+                usercomm.Text = "Address copied: " + lstResults.SelectedItem.ToString
             End If
         Catch ex As Exception
 
@@ -458,9 +458,9 @@ err:
 
     Private Sub opnFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles opnFolder.Click
         Try
-            If l.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
+            If lstResults.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
                 ' The quotes keep paths with spaces intact for explorer /select.
-                Shell("explorer /select,""" + l.SelectedItem.ToString + """", AppWinStyle.NormalFocus)
+                Shell("explorer /select,""" + lstResults.SelectedItem.ToString + """", AppWinStyle.NormalFocus)
             End If
         Catch ex As Exception
 
@@ -468,7 +468,7 @@ err:
     End Sub
     Private Sub cpyFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cpyFile.Click
         Try
-            If l.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
+            If lstResults.Items.Count > 0 And IO.File.Exists(usercomm.Text) Then
                 If copyDiolog.ShowDialog() = DialogResult.OK Then
                     str_copyFile = copyDiolog.FileName
                     bckCopy.RunWorkerAsync(usercomm.Text)
@@ -494,7 +494,7 @@ err:
     End Sub
 
     Private Sub ClearToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles ClearToolStripMenuItem.Click
-        l.Items.Clear()
+        lstResults.Items.Clear()
     End Sub
 
     Private Sub CreateNewIndexToolStripMenuItem_Click(sender As Object, e As System.EventArgs) Handles CreateNewIndexToolStripMenuItem.Click

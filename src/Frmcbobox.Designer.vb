@@ -22,23 +22,23 @@ Partial Class Frmcbobox
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.l = New System.Windows.Forms.ListBox()
+        Me.lstResults = New System.Windows.Forms.ListBox()
         Me.txtSearch = New System.Windows.Forms.TextBox()
         Me.Panel1 = New System.Windows.Forms.Panel()
         Me.Panel1.SuspendLayout()
         Me.SuspendLayout()
         '
-        'l
+        'lstResults
         '
-        Me.l.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.l.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.l.FormattingEnabled = True
-        Me.l.HorizontalScrollbar = True
-        Me.l.ItemHeight = 16
-        Me.l.Location = New System.Drawing.Point(0, 0)
-        Me.l.Name = "l"
-        Me.l.Size = New System.Drawing.Size(613, 164)
-        Me.l.TabIndex = 0
+        Me.lstResults.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lstResults.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lstResults.FormattingEnabled = True
+        Me.lstResults.HorizontalScrollbar = True
+        Me.lstResults.ItemHeight = 16
+        Me.lstResults.Location = New System.Drawing.Point(0, 0)
+        Me.lstResults.Name = "lstResults"
+        Me.lstResults.Size = New System.Drawing.Size(613, 164)
+        Me.lstResults.TabIndex = 0
         '
         'txtSearch
         '
@@ -52,7 +52,7 @@ Partial Class Frmcbobox
         '
         'Panel1
         '
-        Me.Panel1.Controls.Add(Me.l)
+        Me.Panel1.Controls.Add(Me.lstResults)
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel1.Location = New System.Drawing.Point(0, 20)
         Me.Panel1.Name = "Panel1"
@@ -79,7 +79,7 @@ Partial Class Frmcbobox
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents l As System.Windows.Forms.ListBox
+    Friend WithEvents lstResults As System.Windows.Forms.ListBox
     Friend WithEvents txtSearch As System.Windows.Forms.TextBox
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
 End Class

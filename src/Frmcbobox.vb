@@ -2,15 +2,15 @@ Public Class Frmcbobox
     Public available As Boolean = True
     Public ind() As Integer
 
-    Private Sub l_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles l.Click
-        Fmain.usercomm.Text = Me.l.Text
+    Private Sub lstResults_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstResults.Click
+        Fmain.usercomm.Text = Me.lstResults.Text
     End Sub
 
-    Private Sub l_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles l.DoubleClick
+    Private Sub lstResults_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstResults.DoubleClick
         Try
             ' Opens the file with its associated application; any failure, including no selection,
             ' shows the message.
-            Process.Start(Me.l.SelectedItem.ToString())
+            Process.Start(Me.lstResults.SelectedItem.ToString())
         Catch
             MsgBox("TheSearcher cannot find any application to open this file")
         End Try
@@ -34,21 +34,21 @@ Public Class Frmcbobox
             ' Blank or whitespace-only input leaves the previous results and title in place
             ' instead of clearing them.
             If Not p = "" Then
-                Me.l.Items.Clear()
+                Me.lstResults.Items.Clear()
                 ' Suspends repainting while items are added, so large result sets draw once at
                 ' EndUpdate.
-                Me.l.BeginUpdate()
+                Me.lstResults.BeginUpdate()
 
                 For i As Integer = 0 To Fmain.searchWithinArr.Count - 1
                     ' InStr returns 0 when absent; Text comparison already ignores case, and
                     ' surrounding spaces were trimmed from the term.
                     If Not InStr(1, Fmain.searchWithinArr(i), p, CompareMethod.Text) = 0 Then
 
-                        Me.l.Items.Add(Fmain.searchWithinArr(i))
+                        Me.lstResults.Items.Add(Fmain.searchWithinArr(i))
                     End If
                 Next
-                Me.l.EndUpdate()
-                Me.Text = "Search with-in search: Showing " & Me.l.Items.Count & " elements."
+                Me.lstResults.EndUpdate()
+                Me.Text = "Search with-in search: Showing " & Me.lstResults.Items.Count & " elements."
 
             End If
 
@@ -63,6 +63,6 @@ Public Class Frmcbobox
     End Sub
 
     Private Sub Frmcbobox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.l.ContextMenuStrip = Fmain.listContxtMnu
+        Me.lstResults.ContextMenuStrip = Fmain.listContxtMnu
     End Sub
 End Class

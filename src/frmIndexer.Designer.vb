@@ -23,7 +23,7 @@ Partial Class frmIndexer
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.bckINdexer = New System.ComponentModel.BackgroundWorker()
-        Me.l = New System.Windows.Forms.Label()
+        Me.lblStatus = New System.Windows.Forms.Label()
         Me.can_ind = New System.Windows.Forms.Button()
         Me.p = New System.Windows.Forms.ProgressBar()
         Me.pbar = New System.Windows.Forms.ProgressBar()
@@ -34,17 +34,17 @@ Partial Class frmIndexer
         Me.bckINdexer.WorkerReportsProgress = True
         Me.bckINdexer.WorkerSupportsCancellation = True
         '
-        'l
+        'lblStatus
         '
-        Me.l.AutoEllipsis = True
-        Me.l.Dock = System.Windows.Forms.DockStyle.Top
-        Me.l.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.l.Location = New System.Drawing.Point(0, 0)
-        Me.l.Name = "l"
-        Me.l.Size = New System.Drawing.Size(325, 49)
-        Me.l.TabIndex = 0
-        Me.l.Text = "TheSearchMan Indexer"
-        Me.l.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblStatus.AutoEllipsis = True
+        Me.lblStatus.Dock = System.Windows.Forms.DockStyle.Top
+        Me.lblStatus.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblStatus.Location = New System.Drawing.Point(0, 0)
+        Me.lblStatus.Name = "lblStatus"
+        Me.lblStatus.Size = New System.Drawing.Size(325, 49)
+        Me.lblStatus.TabIndex = 0
+        Me.lblStatus.Text = "TheSearchMan Indexer"
+        Me.lblStatus.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'can_ind
         '
@@ -80,7 +80,7 @@ Partial Class frmIndexer
         Me.Controls.Add(Me.pbar)
         Me.Controls.Add(Me.p)
         Me.Controls.Add(Me.can_ind)
-        Me.Controls.Add(Me.l)
+        Me.Controls.Add(Me.lblStatus)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.Fixed3D
         Me.MaximizeBox = False
         Me.Name = "frmIndexer"
@@ -93,7 +93,7 @@ Partial Class frmIndexer
 
     End Sub
     Friend WithEvents bckINdexer As System.ComponentModel.BackgroundWorker
-    Friend WithEvents l As System.Windows.Forms.Label
+    Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents can_ind As System.Windows.Forms.Button
     Friend WithEvents p As System.Windows.Forms.ProgressBar
     Friend WithEvents pbar As System.Windows.Forms.ProgressBar

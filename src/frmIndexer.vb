@@ -20,7 +20,7 @@ Public Class frmIndexer
             Me.Controls.Add(indexer)
             If Not Me.bckINdexer.IsBusy Then
                 Fmain.indexing = True
-                Me.l.Text = "Indexing started in " & Me.pbar.Maximum & " drives."
+                Me.lblStatus.Text = "Indexing started in " & Me.pbar.Maximum & " drives."
                 Me.bckINdexer.RunWorkerAsync()
             End If
 

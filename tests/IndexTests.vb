@@ -50,12 +50,12 @@ Public Class IndexTests
         Raise(f.txtFile, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Pump(Function() f.Text.StartsWith("Search Complete: "))
         Assert.EndsWith("s, found: 3 elements.", f.Text)
-        Assert.Equal({"/docs/REPORT.log", "/docs/repart.txt", "/docs/report.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Equal({"/docs/REPORT.log", "/docs/repart.txt", "/docs/report.txt"}, f.lstResults.Items.Cast(Of String)().OrderBy(Function(s) s, StringComparer.Ordinal))
 
         f.txtFile.Text = "other.txt"
         f.StartSearchToolStripMenuItem.PerformClick()
-        Pump(Function() f.l.Items.Count = 1)
-        Assert.Equal("/docs/other.txt", f.l.Items(0))
+        Pump(Function() f.lstResults.Items.Count = 1)
+        Assert.Equal("/docs/other.txt", f.lstResults.Items(0))
     End Sub
 
     <Fact>
@@ -94,7 +94,7 @@ Public Class IndexTests
             Call New SQLiteCommand("drop table files", cn).ExecuteNonQuery()
         End Using
         indexer.GetType().GetMethod("AddFiles", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(indexer, {New String() {"/a.txt"}, 0, 1})
-        Assert.Contains("no such table: files", f.l.Items.Cast(Of String)().Single())
+        Assert.Contains("no such table: files", f.lstResults.Items.Cast(Of String)().Single())
     End Sub
 
     <Fact>

@@ -26,13 +26,13 @@ Public Class SearchTests
         Dim dir = NewFolder("a.txt", "b.log", "sub/c.txt", "report.doc", "reports", "old report.txt")
         Dim f = SearchIn(dir, "*.txt")
         Assert.Contains("count: 3 || " & dir & "\*.txt with", f.Text)
-        Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+        Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.lstResults.Items.Cast(Of String)().OrderBy(Function(s) s))
 
         f.txtFile.Text = "report"
         Raise(f.txtFile, "OnKeyDown", New KeyEventArgs(Keys.Enter))
         Assert.Equal("*report*.*", f.strFile)
         Pump(Function() f.Text.StartsWith("done in ["))
-        Assert.Equal({dir & "/old report.txt", dir & "/report.doc", dir & "/reports"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+        Assert.Equal({dir & "/old report.txt", dir & "/report.doc", dir & "/reports"}, f.lstResults.Items.Cast(Of String)().OrderBy(Function(s) s))
 
         ' A folder that already ends in "\" gets no second one.
         SearchIn(dir & "\", "report")
@@ -40,20 +40,20 @@ Public Class SearchTests
 
         ' A line break pasted at the end of either box is no part of the search.
         SearchIn(dir & vbCrLf, "*.txt" & vbCrLf)
-        Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+        Assert.Equal({dir & "/a.txt", dir & "/old report.txt", dir & "/sub/c.txt"}, f.lstResults.Items.Cast(Of String)().OrderBy(Function(s) s))
     End Sub
 
     <Fact>
     Sub AnEmptyFolderBoxIsRefusedAndNothingIsSearched()
         Dim f = StartMain()
-        f.l.Items.Add("earlier result")
+        f.lstResults.Items.Add("earlier result")
         f.txtFile.Text = "*.txt"
         Dim seen = Answer("OK")
         f.StartSearchToolStripMenuItem.PerformClick()
         Wait(500)
         Assert.Equal({"Please check that the Folder Name and/or File Name are correctly placed."}, seen)
         Assert.Equal("", f.txtFile.Text & f.txtFolder.Text)
-        Assert.Equal({"earlier result"}, f.l.Items.Cast(Of String)())
+        Assert.Equal({"earlier result"}, f.lstResults.Items.Cast(Of String)())
     End Sub
 
     <Fact>
@@ -75,7 +75,7 @@ Public Class SearchTests
         Pump(Function() f.Text.StartsWith("done in ["))
         Dim found = CInt(f.Text.Split({"count: "}, StringSplitOptions.None)(1).Split(" "c)(0))
         Assert.InRange(found, 0, all - 1)
-        Assert.Equal(found, f.l.Items.Count)
+        Assert.Equal(found, f.lstResults.Items.Count)
     End Sub
 
     <Fact>
@@ -90,7 +90,7 @@ Public Class SearchTests
         f.StartSearchToolStripMenuItem.PerformClick()
         Pump(Function() f.Text.StartsWith("done in [") And f.Text.Contains(dir))
         Wait(500)
-        Assert.Equal({dir & "/a.txt"}, f.l.Items.Cast(Of String)())
+        Assert.Equal({dir & "/a.txt"}, f.lstResults.Items.Cast(Of String)())
     End Sub
 
     <Fact>
@@ -103,7 +103,7 @@ Public Class SearchTests
         early.BeginSearch(dir & "\*.txt")
         early.CreateControl()
         Pump(Function() f.Text.StartsWith("done in ["))
-        Assert.Equal({dir & "/a.txt"}, f.l.Items.Cast(Of String)())
+        Assert.Equal({dir & "/a.txt"}, f.lstResults.Items.Cast(Of String)())
 
         ' New criteria during a walk start it again; the aborted walk's end leaves the new one be.
         Dim searcher As New Global.TheSearcher.TSM_searcher.search_em_all
@@ -112,7 +112,7 @@ Public Class SearchTests
         Wait(10)
         searcher.SearchCriteria = "/usr\*.dll"
         Pump(Function() searcher.IsDisposed)
-        Assert.Equal(dlls.OrderBy(Function(s) s), f.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+        Assert.Equal(dlls.OrderBy(Function(s) s), f.lstResults.Items.Cast(Of String)().OrderBy(Function(s) s))
     End Sub
 
     <Fact>
@@ -123,7 +123,7 @@ Public Class SearchTests
         Dim within = Forms.Frmcbobox
         Assert.True(within.Visible)
         within.txtSearch.Text = "ALPHA"
-        Assert.Equal({dir & "/alpha.txt", dir & "/alphabet.log"}, within.l.Items.Cast(Of String)().OrderBy(Function(s) s))
+        Assert.Equal({dir & "/alpha.txt", dir & "/alphabet.log"}, within.lstResults.Items.Cast(Of String)().OrderBy(Function(s) s))
         Assert.Equal("Search with-in search: Showing 2 elements.", within.Text)
     End Sub
 
@@ -131,15 +131,15 @@ Public Class SearchTests
     Sub AClickedResultCanBeCopiedAndTheListCleared()
         Dim dir = NewFolder("a.txt")
         Dim f = SearchIn(dir, "a.txt")
-        f.l.SelectedIndex = 0
-        Raise(f.l, "OnClick", EventArgs.Empty)
+        f.lstResults.SelectedIndex = 0
+        Raise(f.lstResults, "OnClick", EventArgs.Empty)
         Assert.Equal(dir & "/a.txt", f.usercomm.Text)
 
         f.cpyAdd.PerformClick()
         Assert.Equal(dir & "/a.txt", Clipboard.GetText())
         Assert.Equal("Address copied: " & dir & "/a.txt", f.usercomm.Text)
 
-        Raise(f.l, "OnClick", EventArgs.Empty)
+        Raise(f.lstResults, "OnClick", EventArgs.Empty)
         Answer("OK", f.copyDiolog, dir & "/copy.txt")
         Dim copied = False
         AddHandler f.bckCopy.RunWorkerCompleted, Sub() copied = True
@@ -164,7 +164,7 @@ Public Class SearchTests
         Assert.Contains(balloons, Function(b) b.Contains(dir & "/a.txt") And Not b.StartsWith("File copied."))
 
         f.ClearToolStripMenuItem.PerformClick()
-        Assert.Empty(f.l.Items)
+        Assert.Empty(f.lstResults.Items)
     End Sub
 
     Declare Function chmod Lib "libc" (ByVal path As String, ByVal mode As Integer) As Integer
@@ -178,8 +178,8 @@ Public Class SearchTests
         File.Delete("/tmp/explorer.args")
         Environment.SetEnvironmentVariable("PATH", "/tmp:" & Environment.GetEnvironmentVariable("PATH"))
         Dim f = SearchIn(dir, "*.txt")
-        f.l.SelectedIndex = 0
-        Raise(f.l, "OnClick", EventArgs.Empty)
+        f.lstResults.SelectedIndex = 0
+        Raise(f.lstResults, "OnClick", EventArgs.Empty)
         f.opnFolder.PerformClick()
         Pump(Function() File.Exists("/tmp/explorer.args") AndAlso File.ReadAllText("/tmp/explorer.args").EndsWith(vbLf))
         Assert.Equal("/select," & dir & "/a b.txt" & vbLf, File.ReadAllText("/tmp/explorer.args"))
@@ -189,10 +189,10 @@ Public Class SearchTests
     Sub DoubleClickOnAResultWhoseFileIsGoneSaysSo()
         Dim dir = NewFolder("a.txt")
         Dim f = SearchIn(dir, "*.txt")
-        f.l.SelectedIndex = 0
+        f.lstResults.SelectedIndex = 0
         File.Delete(dir & "/a.txt")
         Dim seen = Answer("OK")
-        Raise(f.l, "OnDoubleClick", EventArgs.Empty)
+        Raise(f.lstResults, "OnDoubleClick", EventArgs.Empty)
         Assert.Equal({"This file doesn't exists"}, seen)
     End Sub
 

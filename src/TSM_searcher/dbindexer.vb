@@ -124,7 +124,7 @@ Public Class dbindexer
                 Next
 
                 If Not find Then
-                    Fmain.l.Items.Add(ex.ToString)
+                    Fmain.lstResults.Items.Add(ex.ToString)
                 End If
 
                 Me.errorCounts += 1
@@ -193,7 +193,7 @@ Public Class dbindexer
 
             ' Progress errors are ignored so the completion check below still runs.
             frmIndexer.pbar.Value += 1
-            frmIndexer.l.Text = "Indexed: " & frmIndexer.pbar.Value & " drives of total " & frmIndexer.pbar.Maximum
+            frmIndexer.lblStatus.Text = "Indexed: " & frmIndexer.pbar.Value & " drives of total " & frmIndexer.pbar.Maximum
 
         Catch ex As Exception
 
@@ -207,7 +207,7 @@ Public Class dbindexer
         If finishedthreads = threadcount - 1 Then
 
             ' ripristinamento aggiornamento lista
-            Fmain.l.EndUpdate()
+            Fmain.lstResults.EndUpdate()
 
             ' The commit comes after EndUpdate and before the connection closes; all pending
             ' inserts were queued ahead of this call on the UI thread.
@@ -217,7 +217,7 @@ Public Class dbindexer
 
             watch.Stop()
             Fmain.usercomm.Text = "Indexed in " & watch.ElapsedMilliseconds / 1000 & "s ,files count: " & getcount & " with errors " & errorCounts
-            frmIndexer.l.Text = "Indexed all drives: " & (watch.ElapsedMilliseconds / 1000) & "s"
+            frmIndexer.lblStatus.Text = "Indexed all drives: " & (watch.ElapsedMilliseconds / 1000) & "s"
             getcount = 0
             errorCounts = 0
 
@@ -343,7 +343,7 @@ Public Class dbindexer
         threadcount = strdrives.Count
 
 
-        Fmain.l.BeginUpdate()
+        Fmain.lstResults.BeginUpdate()
 
         For p = 0 To strdrives.Count - 2
             thrd(p) = New System.Threading.Thread(AddressOf ThreadProcedure)

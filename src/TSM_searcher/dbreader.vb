@@ -81,18 +81,18 @@ Namespace TSM_searcher
 
             Dim errorCounts As Long
 
-            Fmain.l.BeginUpdate()
+            Fmain.lstResults.BeginUpdate()
 
             While (count > 0)
                 count -= 1
                 Try
-                    Fmain.l.Items.Add(files(startIndex + count))
+                    Fmain.lstResults.Items.Add(files(startIndex + count))
                 Catch ex As Exception
                     errorCounts += 1
                 End Try
             End While
 
-            Fmain.l.EndUpdate()
+            Fmain.lstResults.EndUpdate()
             stp.Stop()
 
             Fmain.Text = "Search Complete: " & stp.ElapsedMilliseconds / 1000 & "s, found: " & lst.Count & " elements."

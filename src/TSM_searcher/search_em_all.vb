@@ -1,9 +1,9 @@
 Imports System.IO
 Namespace TSM_searcher
 ''' <summary>
-''' Control that searches the file system on one worker thread and fills Fmain.l in batches posted
-''' to the UI thread. It disposes itself when the search ends, so each instance serves a single
-''' search.
+''' Control that searches the file system on one worker thread and fills Fmain.lstResults in
+''' batches posted to the UI thread. It disposes itself when the search ends, so each instance
+''' serves a single search.
 ''' </summary>
 Public Class search_em_all
     Inherits Control
@@ -83,7 +83,7 @@ Public Class search_em_all
         While (count > 0)
             count -= 1
             Try
-                Fmain.l.Items.Add(files(startIndex + count))
+                Fmain.lstResults.Items.Add(files(startIndex + count))
             Catch ex As Exception
                 Me.errorCounts += 1
             End Try
@@ -104,9 +104,9 @@ Public Class search_em_all
             ' If the window handle isn't created yet, calling BeginInvoke might throw an exception.
             ' Instead, don't start the search now but set a flag. The search will be begun in the 
             ' OnHandleCreated method.
-            Fmain.l.Items.Clear()
+            Fmain.lstResults.Items.Clear()
 
-            Fmain.l.BeginUpdate()
+            Fmain.lstResults.BeginUpdate()
             thrd = New System.Threading.Thread(AddressOf ThreadProcedure)
             thrd.Start(str)
             _searching = True
@@ -144,7 +144,7 @@ Public Class search_em_all
 
 
         ' Make the GUI immediately available to accept more user input
-        Fmain.l.EndUpdate()
+        Fmain.lstResults.EndUpdate()
         ' A walk aborted by SearchCriteria ends here; the control goes on with the new walk.
         If _abortedForRestart > 0 Then
             _abortedForRestart -= 1
@@ -260,10 +260,10 @@ Public Class search_em_all
 
         ' With an empty list this is ReDim (-1), which gives a zero-length array. Items are stored
         ' lowercased and in list order.
-        ReDim Fmain.searchWithinArr(Fmain.l.Items.Count - 1)
+        ReDim Fmain.searchWithinArr(Fmain.lstResults.Items.Count - 1)
 
-        For i = 0 To Fmain.l.Items.Count - 1
-            Fmain.searchWithinArr(i) = Fmain.l.Items.Item(i).ToString.ToLower
+        For i = 0 To Fmain.lstResults.Items.Count - 1
+            Fmain.searchWithinArr(i) = Fmain.lstResults.Items.Item(i).ToString.ToLower
         Next
 
     End Sub
